@@ -30,11 +30,23 @@ Partial Public Class Expiry
     End Sub
 
     Private Sub btnPurchase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPurchase.Click
-        Diagnostics.Process.Start(_strURL)
+        OpenPurchasePage()
     End Sub
 
     Private Sub lblURL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblURL.Click
-        Diagnostics.Process.Start(_strURL)
+        OpenPurchasePage()
+    End Sub
+
+    ''' <summary>
+    ''' Opens the purchase URL in the desktop's browser. Mono does not shell-execute a URL, so there it
+    ''' goes to xdg-open.
+    ''' </summary>
+    Private Sub OpenPurchasePage()
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Diagnostics.Process.Start("xdg-open", _strURL)
+        Else
+            Diagnostics.Process.Start(_strURL)
+        End If
     End Sub
 
     Private Sub _objTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _objTimer.Elapsed

@@ -35,7 +35,7 @@ Partial Class MainForm
     lblKeyPresses.ForeColor = System.Drawing.Color.White
     lblKeyPresses.Location = New System.Drawing.Point(0, 0)
     lblKeyPresses.Name = "lblKeyPresses"
-    lblKeyPresses.Size = New System.Drawing.Size(600, 23)
+    lblKeyPresses.Size = New System.Drawing.Size(600, 27)
     lblKeyPresses.TabIndex = 0
     lblKeyPresses.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
     '
@@ -46,7 +46,7 @@ Partial Class MainForm
     lblInstrument.ForeColor = System.Drawing.Color.White
     lblInstrument.Location = New System.Drawing.Point(0, 352)
     lblInstrument.Name = "lblInstrument"
-    lblInstrument.Size = New System.Drawing.Size(600, 23)
+    lblInstrument.Size = New System.Drawing.Size(600, 27)
     lblInstrument.TabIndex = 1
     lblInstrument.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
     '

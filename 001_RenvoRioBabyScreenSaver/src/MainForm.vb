@@ -29,6 +29,37 @@ Public Class MainForm
 
   End Sub
 
+  ''' <summary>
+  ''' Starts the screen saver: reads the config, nags about a licence key that the check refuses or
+  ''' that is temporary, disables the Start button and starts the worker.
+  ''' </summary>
+  Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+
+    LoadConfig()
+
+    Dim strError As String = ""
+    Dim dtExpiryDate As Date
+    Select Case frmOptions.CheckLicenseKey(Me("LicenseKey"), strError, dtExpiryDate)
+      Case frmOptions.LicenseKeyStatus.Invalid
+        _winExpiry.ShowMessage("This license key is invalid", strURL, True)
+        _winExpiry.Show(Me)
+      Case frmOptions.LicenseKeyStatus.Expired
+        _winExpiry.ShowMessage("This license key has expired on " & dtExpiryDate.ToString, strURL, True)
+        _winExpiry.Show(Me)
+      Case frmOptions.LicenseKeyStatus.Temporary
+        _winExpiry.ShowMessage("This temporary license key expires on " & dtExpiryDate.ToString, strURL, False)
+        _winExpiry.Show(Me)
+    End Select
+
+    objDisableStart = New DisableStart
+    objDisableStart.EnableStartMenuButton(False)
+    _objWorker = New Worker(Me)
+    _objWorkerThread = New Thread(AddressOf _objWorker.StartThread)
+    _objWorkerThread.Start()
+    booRunning = True
+
+  End Sub
+
 #Region "Config events and methods"
 
   ''' <summary>
@@ -39,7 +70,7 @@ Public Class MainForm
 
     Me.Update()
     Dim strPath As String = Application.ExecutablePath
-    strPath = Strings.Left(strPath, strPath.LastIndexOf("\"))
+    strPath = Strings.Left(strPath, strPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
     conf_objXML = New Xml.XmlDocument
     conf_objXML.Load(strPath.TrimEnd("\"c) & "\BabyScreenSaver.exe.config")
     conf_strExitString = Me.ConfigSetting("QuitWord")
@@ -58,7 +89,7 @@ Public Class MainForm
   Private Sub SaveConfig()
 
     Dim strThisPath As String = Application.ExecutablePath()
-    Dim strPath As String = Strings.Left(strThisPath, strThisPath.LastIndexOf("\"))
+    Dim strPath As String = Strings.Left(strThisPath, strThisPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
     conf_objXML.Save(strPath.TrimEnd("\"c) & "\BabyScreenSaver.exe.config")
 
   End Sub
@@ -96,7 +127,7 @@ Public Class MainForm
       ' counts when typed after other keys.
       If (strKeyPresses.ToLower.EndsWith(conf_strExitString.ToLower) = True) Then
         Try
-          _objWorker.Finalize()
+          _objWorker.Instrument1.Dispose()
           Application.Exit()
         Catch eX As Exception
           Try

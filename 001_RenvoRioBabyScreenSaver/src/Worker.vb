@@ -80,12 +80,12 @@ Public Class Worker
             Else
                 'try relative to executing app as well
                 Dim strRelativePath As String = Application.ExecutablePath
-                ' Left keeps everything before the last backslash. Example: "C:\a\b.scr" becomes
+                ' Left keeps everything before the last directory separator. Example: "C:\a\b.scr" becomes
                 ' "C:\a".
-                strRelativePath = Left(strRelativePath, strRelativePath.LastIndexOf("\"))
-                If System.IO.Directory.Exists(strRelativePath.TrimEnd("\"c) & "\" & _strImagePath) Then
+                strRelativePath = Left(strRelativePath, strRelativePath.LastIndexOf(IO.Path.DirectorySeparatorChar))
+                If System.IO.Directory.Exists(IO.Path.Combine(strRelativePath, _strImagePath)) Then
 
-                    chrImages = System.IO.Directory.GetFiles(strRelativePath.TrimEnd("\"c) & "\" & _strImagePath, "*.jpg")
+                    chrImages = System.IO.Directory.GetFiles(IO.Path.Combine(strRelativePath, _strImagePath), "*.jpg")
 
                     If chrImages.Length > 0 Then
                         Dim i As Integer

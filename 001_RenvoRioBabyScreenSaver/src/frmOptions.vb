@@ -11,7 +11,7 @@ Public Class frmOptions
     Private _strLicenseKey As String
     Private _strImageDirectory As String
 
-    Private Enum LicenseKeyStatus
+    Friend Enum LicenseKeyStatus
         Valid = 0
         Expired = 1
         Temporary = 2
@@ -151,9 +151,9 @@ Public Class frmOptions
             Else
                 'also check relative to the executable
                 Dim strAppPath As String = Application.ExecutablePath
-                ' This keeps the folder part of the path without the trailing backslash. For
+                ' This keeps the folder part of the path without the trailing directory separator. For
                 ' example, C:\App\x.exe becomes C:\App.
-                strAppPath = Strings.Left(strAppPath, strAppPath.LastIndexOf("\"))
+                strAppPath = Strings.Left(strAppPath, strAppPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
                 If System.IO.Directory.Exists(strAppPath.TrimEnd("\"c) + "\" + txtImageDirectory.Text) Then
                     boolImageDirectoryValid = True
                 Else
@@ -195,7 +195,7 @@ Public Class frmOptions
         ' The form is repainted before the file is read.
         Me.Update()
         Dim strAppPath As String = Application.ExecutablePath
-        strAppPath = Strings.Left(strAppPath, strAppPath.LastIndexOf("\"))
+        strAppPath = Strings.Left(strAppPath, strAppPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
 
         conf_objXML = New XmlDocument()
         ' The file name is fixed and does not follow the executable's name. A missing or malformed
@@ -205,7 +205,7 @@ Public Class frmOptions
 
     Private Sub SaveConfig()
         Dim strAppPath As String = Application.ExecutablePath
-        strAppPath = Strings.Left(strAppPath, strAppPath.LastIndexOf("\"))
+        strAppPath = Strings.Left(strAppPath, strAppPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
         ' The whole document is written back over the file it was loaded from.
         conf_objXML.Save(strAppPath.TrimEnd("\"c) & "\BabyScreenSaver.exe.config")
     End Sub
@@ -259,7 +259,7 @@ Public Class frmOptions
 
 #Region " licence key "
 
-    Private Function CheckLicenseKey(ByVal strKey As String, ByRef strError As String, ByRef dtExpiryDate As Date) As LicenseKeyStatus
+    Friend Shared Function CheckLicenseKey(ByVal strKey As String, ByRef strError As String, ByRef dtExpiryDate As Date) As LicenseKeyStatus
         Dim strParts() As String
         Dim l1, l2, l3, l4 As Long
         Dim strDecryptedKey As String

@@ -26,7 +26,7 @@ Public Class frmPreview
 
     Try
       Dim strThisPath As String = Application.ExecutablePath()
-      Dim strPath As String = Strings.Left(strThisPath, strThisPath.LastIndexOf("\"))
+      Dim strPath As String = Strings.Left(strThisPath, strThisPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
       Dim objXML As New System.Xml.XmlDocument
       objXML.Load(strPath.TrimEnd("\"c) & "\BabyScreenSaver.exe.config")
       Return objXML.SelectSingleNode("/configuration/appSettings/add[@key='" & strKey & "']/@value").Value
