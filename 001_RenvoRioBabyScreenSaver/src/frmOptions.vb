@@ -172,6 +172,19 @@ Public Class frmOptions
         Me.Close()
     End Sub
 
+    Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        Me("QuitWord") = txtExitWord.Text
+        Me("MaxImageSize") = selMaxImageSize.Value
+        Me("MaxObjects") = selMaxObjects.Value
+        Me("MinTextSize") = selMinFontSize.Value
+        Me("MaxTextSize") = selMaxFontSize.Value
+        ' A key or folder that its check refused is not saved.
+        If boolLicenseKeyValid Then Me("LicenseKey") = txtLicenseKey.Text
+        If boolImageDirectoryValid Then Me("ImageDirectory") = txtImageDirectory.Text
+        SaveConfig()
+        Me.Close()
+    End Sub
+
     Private Sub btnImageDirectory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImageDirectory.Click
         ImageDirectoryBrowser.SelectedPath = txtImageDirectory.Text
         ImageDirectoryBrowser.ShowNewFolderButton = True
