@@ -146,6 +146,7 @@ Public Class Worker
         ' not called on the UI thread. 50 ms gives about 20 draw ticks a second.
         _objObjectTimer.Interval = 50
         _objObjectTimer.Start()
+        _objBGTimer.Start()
     End Sub
 
     Private Sub _objBGTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _objBGTimer.Elapsed

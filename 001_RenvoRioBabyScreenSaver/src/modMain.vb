@@ -16,7 +16,7 @@ Module modMain
             'find out if another instance of this proc is already running
             'if so, don't let this one run.
             'No need to allow multiple instances under any circumstances.
-            If Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).GetLength(0) > 1 Then Application.Exit()
+            If Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).GetLength(0) > 1 Then Exit Sub
 
             ' Element 0 is the executable path, so a length of 1 means no arguments.
             clArgs = Environment.GetCommandLineArgs
