@@ -61,17 +61,19 @@ Public Class ScreenSaverTests
         Assert.Matches(New Regex("^80 [0-9A-F]{2} 00\r?$", RegexOptions.Multiline), midi.ToString())
     End Sub
 
-    <Fact>
-    Public Sub TypingTheQuitWordInAnyCaseEndsTheScreenSaver()
-        WriteConfig("QuitWord", "Bye")
+    <Theory>
+    <InlineData("Bye", "xxby", "E")>
+    <InlineData("", "xxqui", "T")>
+    Public Sub TypingTheQuitWordInAnyCaseEndsTheScreenSaver(quitWord As String, firstKeys As String, lastKey As String)
+        WriteConfig("QuitWord", quitWord)
         ' As in the program, the form runs its own message loop, which the quit word ends.
         OnOwnThread(Sub()
                         Dim form As New MainForm
                         Dim visibleBeforeTheLastKey As Boolean
                         AddHandler form.Shown, Sub()
-                                                   Type(form, "xxby")
+                                                   Type(form, firstKeys)
                                                    visibleBeforeTheLastKey = form.Visible
-                                                   Type(form, "E")
+                                                   Type(form, lastKey)
                                                End Sub
                         Application.Run(form)
                         Assert.True(visibleBeforeTheLastKey)
