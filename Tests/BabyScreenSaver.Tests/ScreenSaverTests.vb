@@ -61,6 +61,36 @@ Public Class ScreenSaverTests
         Assert.Matches(New Regex("^80 [0-9A-F]{2} 00\r?$", RegexOptions.Multiline), midi.ToString())
     End Sub
 
+    <Fact>
+    Public Sub AClickAddsARandomCharacterButTypesNoKey()
+        WriteConfig("MaxObjects", "50")
+        Using form As New MainForm
+            form.Show()
+            For i As Integer = 1 To 20
+                Raise(form, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+            Next
+            Dim letters = form.Controls.OfType(Of Label).Except({form.lblKeyPresses, form.lblInstrument}).ToList()
+            Assert.NotEmpty(letters)
+            Assert.All(letters, Sub(letter) Assert.InRange(AscW(letter.Text.Single()), 38, 121))
+            Assert.Equal("", form.lblKeyPresses.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheWindowsKeyAndCtrlEscAreSwallowedButNotEscapeAlone()
+        WriteConfig()
+        Using form As New MainForm
+            form.Show()
+            Dim windowsKey As New KeyEventArgs(Keys.LWin), ctrlEscape As New KeyEventArgs(Keys.Escape Or Keys.Control), escape As New KeyEventArgs(Keys.Escape)
+            For Each e In {windowsKey, ctrlEscape, escape}
+                Raise(form, "OnKeyDown", e)
+            Next
+            Assert.True(windowsKey.Handled)
+            Assert.True(ctrlEscape.Handled)
+            Assert.False(escape.Handled)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("Bye", "xxby", "E")>
     <InlineData("", "xxqui", "T")>
