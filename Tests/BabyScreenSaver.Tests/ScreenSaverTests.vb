@@ -42,7 +42,7 @@ Public Class ScreenSaverTests
                 Next
                 Assert.Equal("fghijklmnopqrstuvwxy", form.lblKeyPresses.Text)
 
-                Dim letters = form.Controls.OfType(Of Label).Except({form.lblKeyPresses, form.lblInstrument}).ToList()
+                Dim letters = LetterSprites(form)
                 Assert.NotEmpty(letters)
                 Assert.All(letters, Sub(letter)
                                         Assert.NotEqual(letter.ForeColor, letter.BackColor)
@@ -69,7 +69,7 @@ Public Class ScreenSaverTests
             For i As Integer = 1 To 20
                 Raise(form, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
             Next
-            Dim letters = form.Controls.OfType(Of Label).Except({form.lblKeyPresses, form.lblInstrument}).ToList()
+            Dim letters = LetterSprites(form)
             Assert.NotEmpty(letters)
             Assert.All(letters, Sub(letter) Assert.InRange(AscW(letter.Text.Single()), 38, 121))
             Assert.Equal("", form.lblKeyPresses.Text)

@@ -41,6 +41,11 @@ Friend Module TestSupport
         GetType(Control).GetMethod(onMethod, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {e})
     End Sub
 
+    ''' <summary>The letters that key presses and clicks added: every label but the form's own two.</summary>
+    Friend Function LetterSprites(form As MainForm) As List(Of Label)
+        Return form.Controls.OfType(Of Label).Except({form.lblKeyPresses, form.lblInstrument}).ToList()
+    End Function
+
     Friend Sub Type(form As Form, keys As String)
         For Each key In keys
             Raise(form, "OnKeyPress", New KeyPressEventArgs(key))
