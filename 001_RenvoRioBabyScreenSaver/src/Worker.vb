@@ -36,7 +36,7 @@ Public Class Worker
         'Load images if any
         Dim chrImages As String() = {}
         Try
-            _objects = New ArrayList
+            _objects = ArrayList.Synchronized(New ArrayList)
 
             _objMainForm = objMainForm
             _objRandom = New Random
@@ -72,9 +72,14 @@ Public Class Worker
                         _objMainForm.lblKeyPresses.Text = "Scaling images... " & i + 1 & " of " & UBound(chrImages) + 1
                         _objMainForm.lblKeyPresses.Refresh()
 
-                        objImg = System.Drawing.Image.FromFile(chrImages(i))
+                        ' A file that is not a readable image is skipped.
+                        Try
+                            objImg = System.Drawing.Image.FromFile(chrImages(i))
 
-                        _aryImages(i) = ProcessImage(objImg)
+                            _aryImages(i) = ProcessImage(objImg)
+                            objImg.Dispose()
+                        Catch
+                        End Try
                     Next
                 End If
             Else
@@ -95,12 +100,17 @@ Public Class Worker
                             _objMainForm.lblKeyPresses.Text = "Scaling images... " & i + 1 & " of " & UBound(chrImages) + 1
                             _objMainForm.lblKeyPresses.Refresh()
 
-                            objImg = System.Drawing.Image.FromFile(chrImages(i))
-                            _aryImages(i) = ProcessImage(objImg)
+                            Try
+                                objImg = System.Drawing.Image.FromFile(chrImages(i))
+                                _aryImages(i) = ProcessImage(objImg)
+                                objImg.Dispose()
+                            Catch
+                            End Try
                         Next
                     End If
                 End If
             End If
+            _aryImages = Array.FindAll(_aryImages, Function(objImage) objImage IsNot Nothing)
 
             _objMainForm.lblKeyPresses.Text = ""
             _objMainForm.lblKeyPresses.Refresh()
@@ -199,8 +209,9 @@ Public Class Worker
 
     Private Sub _objObjectTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _objObjectTimer.Elapsed
         Dim obj As DynamicObject
-        ' A failing Draw is swallowed so the remaining objects still get their turn this tick.
-        For Each obj In _objects
+        ' A failing Draw is swallowed so the remaining objects still get their turn this tick. The
+        ' loop walks a copy, since Draw may remove its object from the list.
+        For Each obj In _objects.ToArray()
             Try
                 obj.Draw()
             Catch
@@ -383,6 +394,8 @@ Public Class Worker
             Dim objPen2 As New Pen(objDrawBlack, 2)
             objGraphic.DrawLine(objPen1, 0, 0, newX, newY)
             objGraphic.DrawLine(objPen1, newX, 0, 0, newY)
+            objPen1.Dispose()
+            objPen2.Dispose()
 
             If strWatermarkText <> "" Then
                 Dim objfont As New Font(FontFamily.GenericSansSerif, CInt(ConfigurationSettings.AppSettings("WatermarkTextSize")), FontStyle.Regular)
@@ -392,9 +405,15 @@ Public Class Worker
                 ' The text sits at 52.5% of the height; for newY 300 that is y 157.5.
                 objGraphic.DrawString("© " & Now.Year & " " & strWatermarkText, objfont, objDrawBlack, New RectangleF(2, newY / 2 * 1.05 + 2, newX, 40), objStringFormat)
                 objGraphic.DrawString("© " & Now.Year & " " & strWatermarkText, objfont, objDrawWhite, New RectangleF(0, newY / 2 * 1.05, newX, 40), objStringFormat)
+                objfont.Dispose()
+                objStringFormat.Dispose()
             End If
+            objDrawWhite.Dispose()
+            objDrawBlack.Dispose()
         End If
 
+
+        objGraphic.Dispose()
 
         'Return the finished image 
         Return objBitmap
@@ -403,6 +422,6 @@ Public Class Worker
     Protected Overrides Sub Finalize()
         MyBase.Finalize()
 
-        Instrument1.Dispose()
+        If Instrument1 IsNot Nothing Then Instrument1.Dispose()
     End Sub
 End Class

@@ -8,6 +8,7 @@ Public Class ScreenSaverTests
         Using photo As New Bitmap(400, 300)
             photo.Save(Path.Combine(folder, "photo.jpg"), Imaging.ImageFormat.Jpeg)
         End Using
+        File.WriteAllText(Path.Combine(folder, "broken.jpg"), "not a photo")
         WriteConfig("MaxImageSize", "120", "ImageDirectory", folder)
         Using form As New MainForm
             form.Show()
@@ -16,6 +17,8 @@ Public Class ScreenSaverTests
             form._objWorker.AddImage()
             Dim sprite = form.Controls.OfType(Of PictureBox).Single()
             Assert.Equal(New Size(120, 90), sprite.Image.Size)
+            ' A file that is no photo is skipped, and the MIDI setup still runs.
+            Assert.NotNull(form._objWorker.Instrument1)
 
             ' An empty key is refused: the nag shows over the screen saver, its OK held back.
             Dim expiry = form.OwnedForms.OfType(Of Expiry).Single()
@@ -52,6 +55,12 @@ Public Class ScreenSaverTests
 
                 ' Every sprite drifts off the form and is dropped.
                 Assert.True(PumpUntil(Function() form._objWorker._objects.Count = 0, 20000))
+
+                ' One tick drops every sprite that has left the form.
+                Type(form, "abcdefghijklmnopqrstuvwxy")
+                form.Width = 1
+                GetType(Worker).GetMethod("_objObjectTimer_Elapsed", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form._objWorker, {Nothing, Nothing})
+                Assert.Empty(form._objWorker._objects)
             End Using
         Finally
             Console.SetOut(standardOutput)
