@@ -42,7 +42,7 @@ Public Class DynamicImage
         _objMainForm = objMainForm
         Me.img = img
 
-        _objRandom = New Random
+        _objRandom = New Random(Guid.NewGuid().GetHashCode())
         dblX = intX
         dblY = intY
         ' Next(20, 50) returns 20 to 49, so each axis moves 5 to 12.25 pixels per Draw. Speed is
@@ -93,7 +93,7 @@ Public Class DynamicText
 
         _objMainForm = objMainForm
 
-        _objRandom = New Random
+        _objRandom = New Random(Guid.NewGuid().GetHashCode())
         dblX = intX
         dblY = intY
         dblDX = _objRandom.Next(20, 50) / 4
@@ -110,7 +110,9 @@ Public Class DynamicText
         label.Font = New Font(label.Font.FontFamily, intFontSize)
         ' The label is sized to the measured text at the chosen font so that the text is not
         ' clipped.
-        Dim sizeF As SizeF = Graphics.FromHwnd(_objMainForm.Handle).MeasureString(strString, label.Font)
+        Dim objGraphics As Graphics = Graphics.FromHwnd(_objMainForm.Handle)
+        Dim sizeF As SizeF = objGraphics.MeasureString(strString, label.Font)
+        objGraphics.Dispose()
         label.Width = CInt(sizeF.Width)
         label.Height = CInt(sizeF.Height)
         label.TextAlign = ContentAlignment.MiddleCenter
