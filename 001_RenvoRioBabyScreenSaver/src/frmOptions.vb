@@ -30,18 +30,18 @@ Public Class frmOptions
 
         txtLicenseKey.Text = Me.ConfigSetting("LicenseKey")
         txtExitWord.Text = Me.ConfigSetting("QuitWord")
-        ' Each stored value must lie inside its TrackBar range (image 10-500, objects 0-50, fonts
+        ' Each stored value is clamped into its TrackBar range (image 10-500, objects 0-50, fonts
         ' 10-300), because setting Value outside that range throws. A missing setting reads as 0.
-        selMaxImageSize.Value = NotNullInt(Me.ConfigSetting("MaxImageSize"))
+        selMaxImageSize.Value = Math.Max(Math.Min(NotNullInt(Me.ConfigSetting("MaxImageSize")), selMaxImageSize.Maximum), selMaxImageSize.Minimum)
         ' The text is set directly because ValueChanged does not fire when the loaded value equals
         ' the designer default.
         txtMaxImageSize.Text = selMaxImageSize.Value
         txtImageDirectory.Text = Me.ConfigSetting("ImageDirectory")
-        selMaxObjects.Value = NotNullInt(Me.ConfigSetting("MaxObjects"))
+        selMaxObjects.Value = Math.Max(Math.Min(NotNullInt(Me.ConfigSetting("MaxObjects")), selMaxObjects.Maximum), selMaxObjects.Minimum)
         txtMaxObjects.Text = selMaxObjects.Value
-        selMinFontSize.Value = NotNullInt(Me.ConfigSetting("MinTextSize"))
+        selMinFontSize.Value = Math.Max(Math.Min(NotNullInt(Me.ConfigSetting("MinTextSize")), selMinFontSize.Maximum), selMinFontSize.Minimum)
         txtMinFontSize.Text = selMinFontSize.Value
-        selMaxFontSize.Value = NotNullInt(Me.ConfigSetting("MaxTextSize"))
+        selMaxFontSize.Value = Math.Max(Math.Min(NotNullInt(Me.ConfigSetting("MaxTextSize")), selMaxFontSize.Maximum), selMaxFontSize.Minimum)
         txtMaxFontSize.Text = selMaxFontSize.Value
 
         ' _strLicenseKey is still Nothing here. VB treats Nothing as "", so an empty key skips
