@@ -348,10 +348,9 @@ Public Class Worker
 
         'figure out which dimension is greater proportionately, 
         'and set both max values accordingly 
-        Dim city As Integer = 1
         ' Square images take the Else branch. Example: 1600x1200 with a max of 400 gives 400x300,
         ' since 1200*400/1600 = 300.
-        If intWidth > intHeight * city Then
+        If intWidth > intHeight Then
             intMaxWidth = _objMainForm.conf_intMaxImageSize
             intMaxHeight = intHeight * intMaxWidth / intWidth
         Else
@@ -360,9 +359,7 @@ Public Class Worker
         End If
 
         ' The watermark flag is always False here, so no watermark is drawn on loaded photos.
-        Dim bmpResized As Drawing.Bitmap = Me.resampleImage(img, intMaxWidth, intMaxHeight, False)
-
-        Return bmpResized
+        Return Me.resampleImage(img, intMaxWidth, intMaxHeight, False)
     End Function
 
     Private Function resampleImage(ByVal origImage As Image, ByVal newX As Integer, ByVal newY As Integer, ByVal boolWatermark As Boolean) As Image

@@ -65,12 +65,10 @@ Module modMain
         Dim intPHandle As Integer
         Dim lngStyle As Integer
         Dim rectn As clsWinAPI.RECT
-        Dim objWinAPI As clsWinAPI
 
         ' A non-numeric handle throws here and ends in the message box in Main.
         intPHandle = Integer.Parse(arg)
 
-        objWinAPI = New clsWinAPI
         rectn = New clsWinAPI.RECT
 
         clsWinAPI.GetClientRect(intPHandle, rectn)
