@@ -88,7 +88,7 @@ Public Class DynamicText
     Dim aryColours() As Color = {Color.Red, Color.Green, Color.Blue, Color.Yellow, Color.Magenta, Color.Cyan}
 
     Friend Sub New(ByRef objMainForm As MainForm, ByVal strString As String, ByVal intX As Integer, ByVal intY As Integer)
-        Dim intCount As Integer
+        Dim intForeColour As Integer
         Dim intColour As Integer
 
         _objMainForm = objMainForm
@@ -122,8 +122,8 @@ Public Class DynamicText
         label.ForeColor = aryColours(intColour)
         ' The background is redrawn until it differs from the text colour, which keeps the text
         ' visible.
-        intCount = intColour
-        Do While intColour = intCount
+        intForeColour = intColour
+        Do While intColour = intForeColour
             intColour = _objRandom.Next(0, aryColours.Length)
         Loop
         label.BackColor = aryColours(intColour)

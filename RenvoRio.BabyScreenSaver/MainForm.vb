@@ -25,7 +25,7 @@ Public Class MainForm
     'Add any initialization after the InitializeComponent() call
     Me.SetStyle(ControlStyles.DoubleBuffer, True)
 
-    AddHandler Me.Load, AddressOf Form1_Load
+    AddHandler Me.Load, AddressOf MainForm_Load
 
   End Sub
 
@@ -33,7 +33,7 @@ Public Class MainForm
   ''' Starts the screen saver: reads the config, nags about a licence key that the check refuses or
   ''' that is temporary, disables the Start button and starts the worker.
   ''' </summary>
-  Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+  Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
 
     LoadConfig()
 
@@ -114,7 +114,7 @@ Public Class MainForm
 
 #End Region
 
-  Private Sub Form1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
+  Private Sub MainForm_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
 
     If booRunning = True Then
 

@@ -34,7 +34,7 @@ Public Class Worker
     Friend Sub New(ByRef objMainForm As MainForm)
         'Initialize variables and set up the object queue
         'Load images if any
-        Dim chrImages As String() = {}
+        Dim strImageFiles As String() = {}
         Try
             _objects = ArrayList.Synchronized(New ArrayList)
 
@@ -63,18 +63,18 @@ Public Class Worker
 
             _strImagePath = _objMainForm("ImageDirectory")
             If System.IO.Directory.Exists(_strImagePath) = True Then
-                chrImages = System.IO.Directory.GetFiles(_strImagePath, "*.jpg")
-                If chrImages.Length > 0 Then
+                strImageFiles = System.IO.Directory.GetFiles(_strImagePath, "*.jpg")
+                If strImageFiles.Length > 0 Then
                     Dim i As Integer
                     Dim objImg As Image
-                    ReDim _aryImages(UBound(chrImages))
-                    For i = 0 To UBound(chrImages)
-                        _objMainForm.lblKeyPresses.Text = "Scaling images... " & i + 1 & " of " & UBound(chrImages) + 1
+                    ReDim _aryImages(UBound(strImageFiles))
+                    For i = 0 To UBound(strImageFiles)
+                        _objMainForm.lblKeyPresses.Text = "Scaling images... " & i + 1 & " of " & UBound(strImageFiles) + 1
                         _objMainForm.lblKeyPresses.Refresh()
 
                         ' A file that is not a readable image is skipped.
                         Try
-                            objImg = System.Drawing.Image.FromFile(chrImages(i))
+                            objImg = System.Drawing.Image.FromFile(strImageFiles(i))
 
                             _aryImages(i) = ProcessImage(objImg)
                             objImg.Dispose()
@@ -90,18 +90,18 @@ Public Class Worker
                 strRelativePath = Left(strRelativePath, strRelativePath.LastIndexOf(IO.Path.DirectorySeparatorChar))
                 If System.IO.Directory.Exists(IO.Path.Combine(strRelativePath, _strImagePath)) Then
 
-                    chrImages = System.IO.Directory.GetFiles(IO.Path.Combine(strRelativePath, _strImagePath), "*.jpg")
+                    strImageFiles = System.IO.Directory.GetFiles(IO.Path.Combine(strRelativePath, _strImagePath), "*.jpg")
 
-                    If chrImages.Length > 0 Then
+                    If strImageFiles.Length > 0 Then
                         Dim i As Integer
                         Dim objImg As Image
-                        ReDim _aryImages(UBound(chrImages))
-                        For i = 0 To UBound(chrImages)
-                            _objMainForm.lblKeyPresses.Text = "Scaling images... " & i + 1 & " of " & UBound(chrImages) + 1
+                        ReDim _aryImages(UBound(strImageFiles))
+                        For i = 0 To UBound(strImageFiles)
+                            _objMainForm.lblKeyPresses.Text = "Scaling images... " & i + 1 & " of " & UBound(strImageFiles) + 1
                             _objMainForm.lblKeyPresses.Refresh()
 
                             Try
-                                objImg = System.Drawing.Image.FromFile(chrImages(i))
+                                objImg = System.Drawing.Image.FromFile(strImageFiles(i))
                                 _aryImages(i) = ProcessImage(objImg)
                                 objImg.Dispose()
                             Catch
@@ -220,7 +220,7 @@ Public Class Worker
     End Sub
 
     Friend Sub DoKeyPress(ByVal chrChar As Char)
-        Dim intPlay, intVelocity As Integer
+        Dim intPlay, intPitch As Integer
         Try
             ' Next(0, 5) gives 0–4: background 1 in 5, image 1 in 5, text 2 in 5, and 4 adds
             ' nothing. At the object cap nothing visual is added, but a note may still play.
@@ -242,13 +242,13 @@ Public Class Worker
         ' A note plays on 3 of 5 key presses.
         If _objRandom.Next(0, 5) < 3 Then
 
-            ' The value is used as the pitch, 50–74. The clamps keep CByte from overflowing if the
+            ' The pitch is 50–74. The clamps keep CByte from overflowing if the
             ' range is widened; with this range they never fire.
-            intVelocity = _objRandom.Next(50, 75)
-            If intVelocity > 255 Then intVelocity = 255
-            If intVelocity < 0 Then intVelocity = 0
+            intPitch = _objRandom.Next(50, 75)
+            If intPitch > 255 Then intPitch = 255
+            If intPitch < 0 Then intPitch = 0
 
-            Dim byPitch As Byte = CByte(intVelocity)
+            Dim byPitch As Byte = CByte(intPitch)
 
             Try
                 Instrument1.PlayNote(byPitch, 32)
@@ -258,7 +258,7 @@ Public Class Worker
             Try
                 ' Only pitches 50–54 (5 of 25 values) change the instrument. A roll of 0 keeps the
                 ' previous patch.
-                If intVelocity < 55 Then
+                If intPitch < 55 Then
                     Select Case _objRandom.Next(0, 10)
                         Case 1
                             bPatchNo = 1
